@@ -193,6 +193,8 @@ Public Class FormAudio
             tWaveformAnalyzerSettings.nStereoVisualizationMode = AudioSoundRecorder.enumWaveformStereoModes.WAVEFORM_STEREOZOOM_MIXED
 
             audioSoundRecorder1.DisplayWaveformAnalyzer.SetGraphicalSettings(tWaveformAnalyzerSettings)
+            ' Open's compact mode starts the window in the view that BtnShowMode gives.
+            If compactMode Then BtnShowMode_Click(Nothing, EventArgs.Empty)
             ' This runs after the analyzer exists, so a file loaded in OPEN mode can be analyzed
             ' and shown.
             Init()
@@ -476,6 +478,8 @@ Public Class FormAudio
 
                 tWaveformAnalyzerSettings.nResolution = nWaveAnalyzerResolution
                 audioSoundRecorder1.DisplayWaveformAnalyzer.SetGraphicalSettings(tWaveformAnalyzerSettings)
+            ' Open's compact mode starts the window in the view that BtnShowMode gives.
+            If compactMode Then BtnShowMode_Click(Nothing, EventArgs.Empty)
                 ' Analysis raises WaveAnalysisStart and then WaveAnalysisStop. Stop enables
                 ' timerDisplayWaveform, which sets the display range once the analysis has ended.
                 audioSoundRecorder1.DisplayWaveformAnalyzer.AnalyzeFullSound()
@@ -1307,7 +1311,7 @@ Public Class FormAudio
 
     End Sub
 
-    Public Sub oSpMikeCtrl_SPMEventButton(ByVal lDeviceID As Integer, ByVal EventId As spmControlDeviceEvent)
+    Public Sub oSpMikeCtrl_SPMEventButton(ByVal lDeviceID As Integer, ByVal EventId As spmControlDeviceEvent) Handles oSpMikeCtrl.SPMEventButton
 
         iPos = iPos + 1
         ' Right drops the first three characters of the enum name before listing it.

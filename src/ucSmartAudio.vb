@@ -47,11 +47,11 @@ Private Shared Sub Register(ByVal t As Type)
     Event DblClick()
     Event onSaveStatus(ByVal saveFile As Boolean)
 
-    Private Sub InteropUserControl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub InteropUserControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
         RaiseEvent Click()
     End Sub
 
-    Private Sub InteropUserControl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub InteropUserControl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
         RaiseEvent DblClick()
     End Sub
     ''' <summary>
@@ -253,6 +253,7 @@ Private Shared Sub Register(ByVal t As Type)
 
     'Control Methods
     Public Sub PlaybackPause()
+        FrmAudio.PlaybackPause()
     End Sub
 
     Public Sub Open(ByVal fileName As String, ByVal compactMode As Boolean)
@@ -278,6 +279,7 @@ Private Shared Sub Register(ByVal t As Type)
             .fileName = m_sFileName
             .mode = m_mMode
             .ucMain = Me
+            .compactMode = compactMode
             ' For example, after Load the title is "Gravação de Som (v3.12)".
             .formTitle = Me.LabelForm & " (v" & Me.Version & ")"
             ' ShowRecButton is read when the window opens, so a later change does not reach a
