@@ -22,7 +22,7 @@ Module ComRegistration
 
     Public Sub RegisterControl(ByVal t As Type)
         Dim version As Version = t.Assembly.GetName().Version
-        Dim typeLibId As Guid = System.Runtime.InteropServices.Marshal.GetTypeLibGuidForAssembly(t.Assembly)
+        Dim typeLibId As New Guid(CType(Attribute.GetCustomAttribute(t.Assembly, GetType(System.Runtime.InteropServices.GuidAttribute)), System.Runtime.InteropServices.GuidAttribute).Value)
 
         Using classKey As RegistryKey = Registry.ClassesRoot.CreateSubKey(ClassKeyName(t))
             classKey.CreateSubKey("Control").Close()

@@ -193,8 +193,6 @@ Public Class FormAudio
             tWaveformAnalyzerSettings.nStereoVisualizationMode = AudioSoundRecorder.enumWaveformStereoModes.WAVEFORM_STEREOZOOM_MIXED
 
             audioSoundRecorder1.DisplayWaveformAnalyzer.SetGraphicalSettings(tWaveformAnalyzerSettings)
-            ' Open's compact mode starts the window in the view that BtnShowMode gives.
-            If compactMode Then BtnShowMode_Click(Nothing, EventArgs.Empty)
             ' This runs after the analyzer exists, so a file loaded in OPEN mode can be analyzed
             ' and shown.
             Init()
@@ -306,7 +304,8 @@ Public Class FormAudio
     End Sub
 
     Private Sub audioSoundRecorder1_SoundExportDone(ByVal sender As System.Object, ByVal e As AudioSoundRecorder.SoundExportDoneEventArgs) Handles audioSoundRecorder1.SoundExportDone
-
+        ' The export's end re-enables the window that SoundExportStarted disabled.
+        ProcessingEnd()
         If e.nResult <> 0 Then
             MessageBox.Show("Export failed with the following error code: " & e.nResult.ToString())
         Else
@@ -478,8 +477,6 @@ Public Class FormAudio
 
                 tWaveformAnalyzerSettings.nResolution = nWaveAnalyzerResolution
                 audioSoundRecorder1.DisplayWaveformAnalyzer.SetGraphicalSettings(tWaveformAnalyzerSettings)
-            ' Open's compact mode starts the window in the view that BtnShowMode gives.
-            If compactMode Then BtnShowMode_Click(Nothing, EventArgs.Empty)
                 ' Analysis raises WaveAnalysisStart and then WaveAnalysisStop. Stop enables
                 ' timerDisplayWaveform, which sets the display range once the analysis has ended.
                 audioSoundRecorder1.DisplayWaveformAnalyzer.AnalyzeFullSound()

@@ -311,6 +311,7 @@ Private Shared Sub Register(ByVal t As Type)
                     .miSobrescrever.Checked = False
             End Select
             .Show()
+            If compactMode Then .BtnShowMode.PerformClick()
         End With
     End Sub
 
