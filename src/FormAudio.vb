@@ -1114,8 +1114,9 @@ Public Class FormAudio
         Try
 
             ' When the player is stopped there is no play position to seek, so the cursor is kept
-            ' as a zero-width selection and moved instead. With no active selection it starts from
-            ' the end of the sound, so holding rewind walks back from the end.
+            ' as a zero-width selection and moved instead. It reads back as not active, so a start
+            ' above 0 counts as the cursor, as in Play. With neither it starts from the end of the
+            ' sound, so holding rewind walks back from the end.
             If audioSoundRecorder1.Status = enumRecorderStates.PLAYER_IS_STOPPED Then
                 ' Move the selection whiile the speechMike is pressed
                 Dim bSelectionIsActive As Boolean = False
@@ -1123,7 +1124,7 @@ Public Class FormAudio
                 Dim nSelectionEnd As Integer = 0
                 audioSoundRecorder1.DisplayWaveformAnalyzer.GetSelection(bSelectionIsActive, nSelectionStart, nSelectionEnd)
                 ' Get the current position or the selection position
-                If bSelectionIsActive Then
+                If bSelectionIsActive Or nSelectionStart > 0 Then
                     nPosition = nSelectionStart
                 Else
                     nPosition = audioSoundRecorder1.RecordedSound.GetDuration()
@@ -1251,13 +1252,13 @@ Public Class FormAudio
                 Dim nSelectionEnd As Integer = 0
                 audioSoundRecorder1.DisplayWaveformAnalyzer.GetSelection(bSelectionIsActive, nSelectionStart, nSelectionEnd)
                 ' Get the current position or the selection position
-                If bSelectionIsActive Then
+                If bSelectionIsActive Or nSelectionStart > 0 Then
                     nPosition = nSelectionStart
                 Else
                     nPosition = audioSoundRecorder1.RecordedSound.GetDuration()
                 End If
-                ' Mirrors FastRewind: with no selection the cursor starts at the end of the sound
-                ' and moves 250 ms per 50 ms tick.
+                ' Mirrors FastRewind: with neither a selection nor a cursor it starts at the end of
+                ' the sound, and moves 250 ms per 50 ms tick.
                 nPosition = nPosition + 250 ' Plus 0,25 s
                 audioSoundRecorder1.DisplayWaveformAnalyzer.SetSelection(True, nPosition, nPosition)
             Else
