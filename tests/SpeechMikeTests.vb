@@ -60,10 +60,10 @@ Module SpeechMikeTests
         Dim active As Boolean, cursor, selectionEnd As Integer
 
         SpeechMikeControlClass.PressButton(mike, spmControlDeviceEvent.spmEVENT_SPEECHMIKE_REWIND_BUTTON_DOWN)
-        Pump(500)
+        Pump(300)
         SpeechMikeControlClass.PressButton(mike, spmControlDeviceEvent.spmEVENT_SPEECHMIKE_REWIND_BUTTON_UP)
         window.audioSoundRecorder1.DisplayWaveformAnalyzer.GetSelection(active, cursor, selectionEnd)
-        Check(cursor <= 3000 - 3 * 250, "the cursor walks back 250 ms a tick from the end, at " & cursor)
+        Check(cursor > 0 AndAlso cursor <= 3000 - 2 * 250, "the cursor walks back 250 ms a tick from the end, at " & cursor)
         Pump(200)
         Dim released As Integer
         window.audioSoundRecorder1.DisplayWaveformAnalyzer.GetSelection(active, released, selectionEnd)
