@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' Called by the control's ComRegisterFunction and ComUnregisterFunction, as regasm calls them:
 ''' marks the class's HKEY_CLASSES_ROOT\CLSID\{ClassId} key as an ActiveX control, and takes those

@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.InteropServices
-Imports Microsoft.Win32
-
 ''' <summary>The control's surface for its host: registration, colours, events, and the window it opens.</summary>
 Module ControlTests
 

@@ -1,7 +1,3 @@
-Imports System.Diagnostics
-Imports System.IO
-Imports SpMikeCtrl
-
 ''' <summary>What the tests share: a host window, the message loop, dialogs, checks and test sounds.</summary>
 Module Fixture
 

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>Marks a test: a Public Sub of a module in this project.</summary>
 <AttributeUsage(AttributeTargets.Method)>
 Friend Class TestAttribute

@@ -1,6 +1,3 @@
-Imports AudioSoundRecorder
-Imports SpMikeCtrl
-
 ''' <summary>The SpeechMike and foot control, and the two hotkeys, as FormAudio answers them.</summary>
 Module SpeechMikeTests
 

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports AudioSoundRecorder
-
 ''' <summary>The recording window's jobs: open, save, play, record by mode, cut and delete.</summary>
 Module WindowTests
 

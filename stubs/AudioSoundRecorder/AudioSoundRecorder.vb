@@ -5,9 +5,6 @@
 ' recording gives a tone in real time, and playback moves the position in real time with no sound.
 ' The renderers are plain panels (Displays.vb). Events come after the call that causes them has
 ' returned, posted to the UI thread through a timer that also paces recording and playback.
-Imports System.Collections.Generic
-Imports System.Diagnostics
-Imports System.Windows.Forms
 
 Namespace AudioSoundRecorder
 

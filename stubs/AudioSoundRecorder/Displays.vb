@@ -1,9 +1,6 @@
 ' Part of the stand-in for the audio component (see AudioSoundRecorder.vb): the renderers are
 ' plain stand-ins. The waveform analyzer is a plain panel that draws the sound's peaks and the
 ' selection; the bars manager draws plain level bars; the VU meter turns the level events on.
-Imports System.Collections.Generic
-Imports System.Drawing
-Imports System.Windows.Forms
 
 Namespace AudioSoundRecorder
 

@@ -1,8 +1,5 @@
 ' Part of the stand-in for the audio component (see AudioSoundRecorder.vb): MP3 is handed on to
 ' Debian's libmp3lame0, which encodes (lame_*) and decodes (hip_decode*).
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Runtime.InteropServices
 
 Namespace AudioSoundRecorder
 

@@ -1,7 +1,6 @@
 ' Part of the stand-in for the audio component (see AudioSoundRecorder.vb): the recorded sound's
 ' playback, editing and export. The speaker is a device: playback moves the position in real time
 ' and makes no sound.
-Imports System.Diagnostics
 
 Namespace AudioSoundRecorder
 

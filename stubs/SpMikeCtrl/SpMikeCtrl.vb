@@ -2,7 +2,6 @@
 ' plain stand-in for a device: by default no device is attached, so FormAudio runs as on a machine
 ' without the microphone. A test's own call attaches devices, presses a button (raising
 ' SPMEventButton on the controls that are active) and reads the LED state last set.
-Imports System.Collections.Generic
 
 Namespace SpMikeCtrl
 
