@@ -302,8 +302,11 @@ Namespace AudioSoundRecorder
         Private Sub m_timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_timer.Tick
             If m_bRecording AndAlso m_recClock.IsRunning Then RecordUntilNow()
             RecordedSound.CheckEnd()
-            For i As Integer = 1 To m_posted.Count
-                m_posted.Dequeue().Invoke()
+            ' What a handler posts, or a message box's loop meets, waits for the next tick.
+            Dim due As Action() = m_posted.ToArray()
+            m_posted.Clear()
+            For Each action As Action In due
+                action()
             Next
         End Sub
 
