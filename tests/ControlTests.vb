@@ -36,6 +36,14 @@ Module ControlTests
         Equal("Gravação de Som (v3.12)", window.Text, "title")
     End Sub
 
+    <Test> Sub ModoGravacaoPicksTheWindowsRecordingMode()
+        Dim control As ucSmartAudio = NewControl()
+        control.ModoGravacao = 3
+        Dim window As FormAudio = OpenWindow(control, ucSmartAudio.eMode.SAVE, TestFile("mode.mp3"))
+        Check(window.miInserir.Checked AndAlso Not window.miContinuar.Checked, "only Inserir checked")
+        Equal(enumRecordingModes.REC_MODE_INSERT, window.m_nBehaviourOnRestartOrPaste, "mode")
+    End Sub
+
     <Test> Sub OpenCompactStartsInTheCompactViewAndOpenFullDoesNot()
         Dim control As ucSmartAudio = NewControl()
         Dim file As String = MakeMp3(3)
