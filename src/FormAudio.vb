@@ -333,8 +333,11 @@ Public Class FormAudio
 
     Private Sub audioSoundRecorder1_RecordingFinalizationDone(ByVal sender As Object, ByVal e As AudioSoundRecorder.RecordingFinalizationDoneEventArgs) Handles audioSoundRecorder1.RecordingFinalizationDone
         If e.nResult = 0 Then
-            ' The waveform reloads only when finalization succeeded.
+            ' The waveform reloads only when finalization succeeded; its analysis re-enables the
+            ' window. On failure nothing is analyzed, so the window is re-enabled here.
             TimerReload.Enabled = True
+        Else
+            ProcessingEnd()
         End If
         BtnRec.Enabled = True
         ' This is the deferred save requested by FormClosing when the user chose Yes while
@@ -658,6 +661,12 @@ Public Class FormAudio
                         e.Cancel = False
 
                 End Select
+                ' A close that is held back keeps the microphone, which was shut down above: it
+                ' starts again as in Load.
+                If e.Cancel And UsePhilips Then
+                    oSpMikeCtrl.Initialize(False)
+                    oSpMikeCtrl.Activate()
+                End If
             Else
                 ' Nothing was recorded or edited, so the close reports no save.
                 iStep = 11
@@ -815,9 +824,10 @@ Public Class FormAudio
             Next
 
             SetLed(SoundRecStatus.Recording)
-            ' fileUpdated follows the start result, and it decides whether closing asks to save.
-            fileUpdated = (enumErrorCodes.NO_ERROR = audioSoundRecorder1.StartFromInputDevice(""))
-            isRecording = True
+            ' A failed start leaves the form not recording. fileUpdated turns on with a started
+            ' recording and stays on, and it decides whether closing asks to save.
+            isRecording = (enumErrorCodes.NO_ERROR = audioSoundRecorder1.StartFromInputDevice(""))
+            fileUpdated = fileUpdated Or isRecording
 
         Catch ex As Exception
             addLog("BtnRec_ButtonClick", ex.Message)
@@ -1495,8 +1505,8 @@ Public Class FormAudio
 
         audioSoundRecorder1.RecordedSound.SeekPlayPosition(5000, enumScaleUnits.UNIT_MILLISECONDS)
 
-        fileUpdated = (enumErrorCodes.NO_ERROR = audioSoundRecorder1.StartFromInputDevice(""))
-        isRecording = True
+        isRecording = (enumErrorCodes.NO_ERROR = audioSoundRecorder1.StartFromInputDevice(""))
+        fileUpdated = fileUpdated Or isRecording
     End Sub
 
     Private Sub BtnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDelete.Click

@@ -128,7 +128,7 @@ Private Shared Sub Register(ByVal t As Type)
 
 #Region "Ctrl Vars"
     Private m_strUser As String
-    Private m_boolRecButton As Boolean
+    Private m_boolRecButton As Boolean = True    'Valor Default para exeibição do botão de gravação quando clicar no botão smartaudio com F9
     Public Property ShowRecButton As Boolean
         Get
             Return m_boolRecButton
@@ -339,10 +339,6 @@ Private Shared Sub Register(ByVal t As Type)
         Button3.Visible = boolExibirPlayer
         Button4.Visible = boolExibirPlayer
         ListBox1.Visible = boolExibirPlayer
-
-        ' Load overwrites this field, so a ShowRecButton value set before Load is lost and the
-        ' button shows.
-        m_boolRecButton = True    'Valor Default para exeibição do botão de gravação quando clicar no botão smartaudio com F9
 
         ' With the test controls hidden, the control shrinks to 81x15.
         If Not boolExibirPlayer Then

@@ -36,6 +36,12 @@ Module ControlTests
         Equal("Gravação de Som (v3.12)", window.Text, "title")
     End Sub
 
+    <Test> Sub ShowRecButtonSetBeforeLoadHidesTheRecordButton()
+        Dim control As ucSmartAudio = NewControl(New ucSmartAudio() With {.ShowRecButton = False})
+        Dim window As FormAudio = OpenWindow(control, ucSmartAudio.eMode.SAVE, TestFile("norec.mp3"))
+        Check(Not window.BtnRec.Visible, "the record button is hidden")
+    End Sub
+
     <Test> Sub ModoGravacaoPicksTheWindowsRecordingMode()
         Dim control As ucSmartAudio = NewControl()
         control.ModoGravacao = 3

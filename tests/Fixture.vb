@@ -4,9 +4,9 @@ Module Fixture
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "smartaudio-tests")
     Private s_host As Form
 
-    ''' <summary>A host window holding a ucSmartAudio that has loaded.</summary>
-    Function NewControl() As ucSmartAudio
-        Dim control As New ucSmartAudio()
+    ''' <summary>A host window holding a ucSmartAudio (a new one, or the one given) that has loaded.</summary>
+    Function NewControl(Optional ByVal control As ucSmartAudio = Nothing) As ucSmartAudio
+        If control Is Nothing Then control = New ucSmartAudio()
         s_host = New Form()
         s_host.Controls.Add(control)
         s_host.Show()
@@ -85,6 +85,7 @@ Module Fixture
         If s_host IsNot Nothing Then s_host.Dispose()
         s_host = Nothing
         SpeechMikeControlClass.DetachAll()
+        AudioSoundRecorder.AudioSoundRecorder.MicrophoneAttached = True
     End Sub
 
     Sub Check(ByVal condition As Boolean, ByVal what As String)

@@ -24,6 +24,11 @@ Module SpeechMikeTests
         WaitIdle(window)
         Equal(enumRecorderStates.PLAYER_IS_STOPPED, window.audioSoundRecorder1.Status, "after the second press")
         Check(WindowTests.Duration(window) > 0, "a sound was recorded")
+        ' Cancel at the save question keeps the device working.
+        Answering(DialogResult.Cancel, AddressOf window.Close)
+        SpeechMikeControlClass.PressButton(mike, spmControlDeviceEvent.spmEVENT_SPEECHMIKE_NEW_RECORD_BUTTON)
+        Pump(300)
+        Equal(enumRecorderStates.RECORDER_IS_RECORDING, window.audioSoundRecorder1.Status, "a press after Cancel")
         CloseWindow(window)
 
         OpenWindow(control, ucSmartAudio.eMode.OPEN, MakeMp3(3))

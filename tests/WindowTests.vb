@@ -75,6 +75,18 @@ Module WindowTests
         Check(WaitFor(Function() window.IsDisposed), "the window closes")
         Equal("True", String.Join(",", statuses), "statuses")
         Check(New FileInfo(file).Length > 0, "the recording is written")
+
+        ' The microphone unplugged while recording, then at the next start: the window comes back
+        ' usable, closing still asks to save, and recording works again once it is back.
+        window = OpenWindow(control, ucSmartAudio.eMode.SAVE, file)
+        window.BtnRec.PerformButtonClick()
+        Pump(500)
+        AudioSoundRecorder.AudioSoundRecorder.MicrophoneAttached = False
+        WaitIdle(window)
+        window.BtnRec.PerformButtonClick()
+        Equal("Deseja salvar a gravação realizada?", String.Join(" | ", Answering(DialogResult.Cancel, AddressOf window.Close)), "what closing asks")
+        AudioSoundRecorder.AudioSoundRecorder.MicrophoneAttached = True
+        Record(window, 300)
     End Sub
 
     <Test> Sub SaveThatCannotWriteSaysSoAndKeepsTheWindow()

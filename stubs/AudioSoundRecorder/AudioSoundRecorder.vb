@@ -78,6 +78,11 @@ Namespace AudioSoundRecorder
         Public Property EncodeWmaVBRQuality As Integer
         Public Property SilenceThreshold As Short
 
+        ' Test's call: unplugs the microphone stand-in (False) or plugs it back in. A recording
+        ' can't start without it, and one that is going on when it is unplugged ends there: what
+        ' was recorded stays, and the finalization reports the error.
+        Public Shared Property MicrophoneAttached As Boolean = True
+
         Public Sub New()
             RecordedSound = New RecordedSoundObject(Me)
             DisplayWaveformAnalyzer = New WaveformAnalyzer(Me)
@@ -178,13 +183,14 @@ Namespace AudioSoundRecorder
             Write(Resample(decoded, nFileRate, m_nRate))
             Post(Sub() RaiseEvent RecordingStarted(Me, EventArgs.Empty))
             PostLevels(decoded)
-            PostRecordingEnd()
+            PostRecordingEnd(enumErrorCodes.NO_ERROR)
             Return enumErrorCodes.NO_ERROR
         End Function
 
         ''' <summary>Starts recording from the microphone stand-in, by the recording mode.</summary>
         Public Function StartFromInputDevice(ByVal sDevice As String) As enumErrorCodes
             If m_bRecording Then Return Fail(enumErrorCodes.ERR_RECORDER_BUSY)
+            If Not MicrophoneAttached Then Return Fail(enumErrorCodes.ERR_INPUT_DEVICE_NOT_FOUND)
             RecordedSound.Stop()
             BeginWrite(m_nRate)
             m_nRecorded = 0
@@ -212,7 +218,7 @@ Namespace AudioSoundRecorder
             RecordUntilNow()
             m_recClock.Stop()
             m_bRecording = False
-            PostRecordingEnd()
+            PostRecordingEnd(enumErrorCodes.NO_ERROR)
         End Sub
 
         Friend Function MsToSample(ByVal nMs As Integer) As Integer
@@ -293,14 +299,19 @@ Namespace AudioSoundRecorder
             If m_bLevels Then Post(Sub() RaiseEvent VUMeterValueChange(Me, New VUMeterValueChangeEventArgs(nPeak, nPeak)))
         End Sub
 
-        Private Sub PostRecordingEnd()
+        Private Sub PostRecordingEnd(ByVal nResult As enumErrorCodes)
             Post(Sub() RaiseEvent RecordingStopped(Me, New RecordingStoppedEventArgs(True)))
             Post(Sub() RaiseEvent RecordingFinalizationStarted(Me, EventArgs.Empty))
-            Post(Sub() RaiseEvent RecordingFinalizationDone(Me, New RecordingFinalizationDoneEventArgs(enumErrorCodes.NO_ERROR)))
+            Post(Sub() RaiseEvent RecordingFinalizationDone(Me, New RecordingFinalizationDoneEventArgs(nResult)))
         End Sub
 
         Private Sub m_timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_timer.Tick
             If m_bRecording AndAlso m_recClock.IsRunning Then RecordUntilNow()
+            If m_bRecording AndAlso Not MicrophoneAttached Then
+                m_recClock.Stop()
+                m_bRecording = False
+                PostRecordingEnd(Fail(enumErrorCodes.ERR_INPUT_DEVICE_NOT_FOUND))
+            End If
             RecordedSound.CheckEnd()
             ' What a handler posts, or a message box's loop meets, waits for the next tick.
             Dim due As Action() = m_posted.ToArray()

@@ -8,6 +8,7 @@ Namespace AudioSoundRecorder
         ERR_LOAD_FAILED
         ERR_UNSUPPORTED_FORMAT
         ERR_EXPORT_FAILED
+        ERR_INPUT_DEVICE_NOT_FOUND
     End Enum
 
     Public Enum enumRecorderStates
