@@ -215,10 +215,15 @@ Namespace AudioSoundRecorder
 
         Public Sub [Stop]()
             If Not m_bRecording Then Exit Sub
+            EndRecording(enumErrorCodes.NO_ERROR)
+        End Sub
+
+        ' Ends the recording, keeping what was recorded; the finalization reports nResult.
+        Private Sub EndRecording(ByVal nResult As enumErrorCodes)
             RecordUntilNow()
             m_recClock.Stop()
             m_bRecording = False
-            PostRecordingEnd(enumErrorCodes.NO_ERROR)
+            PostRecordingEnd(nResult)
         End Sub
 
         Friend Function MsToSample(ByVal nMs As Integer) As Integer
@@ -307,11 +312,7 @@ Namespace AudioSoundRecorder
 
         Private Sub m_timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_timer.Tick
             If m_bRecording AndAlso m_recClock.IsRunning Then RecordUntilNow()
-            If m_bRecording AndAlso Not MicrophoneAttached Then
-                m_recClock.Stop()
-                m_bRecording = False
-                PostRecordingEnd(Fail(enumErrorCodes.ERR_INPUT_DEVICE_NOT_FOUND))
-            End If
+            If m_bRecording AndAlso Not MicrophoneAttached Then EndRecording(Fail(enumErrorCodes.ERR_INPUT_DEVICE_NOT_FOUND))
             RecordedSound.CheckEnd()
             ' What a handler posts, or a message box's loop meets, waits for the next tick.
             Dim due As Action() = m_posted.ToArray()

@@ -119,8 +119,8 @@ Namespace AudioSoundRecorder
 
             ' The decoder's delay is dropped, and with a LAME tag the encoder's delay and padding too,
             ' as lame --decode does.
-            Dim nSkip As Integer = 0, nCount As Integer = output.Count
-            nSkip = Math.Min(Math.Max(encDelay, 0) + DECODER_DELAY, nCount)
+            Dim nCount As Integer = output.Count
+            Dim nSkip As Integer = Math.Min(Math.Max(encDelay, 0) + DECODER_DELAY, nCount)
             If encPadding >= DECODER_DELAY Then nCount = Math.Max(nSkip, nCount - (encPadding - DECODER_DELAY))
             samples = output.GetRange(nSkip, nCount - nSkip).ToArray()
             nRate = info.samplerate
