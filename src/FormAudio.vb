@@ -1419,7 +1419,7 @@ Public Class FormAudio
 
     End Sub
 
-    Private Sub TmTrack_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmFastRewind.Tick
+    Private Sub TmFastRewind_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmFastRewind.Tick
         FastRewind()
     End Sub
 

@@ -156,10 +156,10 @@ Private Shared Sub Register(ByVal t As Type)
             m_FileDeleted = value
         End Set
     End Property
-    Private m_strBuildVersion As Integer
+    Private m_nBuildVersion As Integer
     Public ReadOnly Property BuildVersion As Integer
         Get
-            Return m_strBuildVersion
+            Return m_nBuildVersion
         End Get
     End Property
 
@@ -316,7 +316,7 @@ Private Shared Sub Register(ByVal t As Type)
     End Sub
 
     Private Sub PerformVersion()
-        m_strBuildVersion = 13
+        m_nBuildVersion = 13
         m_strVersion = "3.12"
     End Sub
 
