@@ -431,13 +431,13 @@ Public Class FormAudio
     End Sub
 
 
-    Private Sub SetEncodeFormats(ByRef asr As AudioSoundRecorder.AudioSoundRecorder)
+    Private Sub SetEncodeFormats(ByVal asr As AudioSoundRecorder.AudioSoundRecorder)
 
         asr.EncodeFormats.ForRecording = CType(7, AudioSoundRecorder.enumEncodingFormats)
 
         asr.EncodeFormats.ACM.EncodeMode = AudioSoundRecorder.enumAcmEncodeModes.ACM_ENCODE_MODE_STANDARD
-        asr.EncodeFormats.ACM.CodecIndex = Fix(0)
-        asr.EncodeFormats.ACM.CodecFormatIndex = Fix(0)
+        asr.EncodeFormats.ACM.CodecIndex = 0
+        asr.EncodeFormats.ACM.CodecFormatIndex = 0
 
 
     End Sub
@@ -530,7 +530,6 @@ Public Class FormAudio
             Dim nMonoStereoMode As Integer
             Dim nResampleFrequency As Integer
             Dim nEncodeResolution As Integer
-            Dim tmp As String = ""
 
             ' We take the whole sound (the Length parameter = -1 means "all the sound"):
             nPosition = 0
@@ -550,13 +549,12 @@ Public Class FormAudio
 
             audioSoundRecorder1.EncodeFormats.MP3.EncodeMode = CType(1, enumMp3EncodeModes)
             audioSoundRecorder1.EncodeFormats.MP3.CBR = 16384
-            tmp = ls_FileName
             ' We ask the component to perform the export:
             hotkey_UnLoad()
             ' Hotkeys are released before exporting because a successful export closes the form.
             ' True means only that the request was accepted; the result comes later in
             ' SoundExportDone.
-            Return (enumErrorCodes.NO_ERROR = audioSoundRecorder1.RecordedSound.RequestExportToFile(nResampleFrequency, nMonoStereoMode, nEncodeResolution, nPosition, nLength, tmp))
+            Return (enumErrorCodes.NO_ERROR = audioSoundRecorder1.RecordedSound.RequestExportToFile(nResampleFrequency, nMonoStereoMode, nEncodeResolution, nPosition, nLength, ls_FileName))
         Catch ex As Exception
             addLog("SaveFromFile", ex.Message)
         End Try
@@ -594,7 +592,6 @@ Public Class FormAudio
     Private Sub FormAudio_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Dim iStep As Integer = 0
-        Dim iResult As Integer
         addLog("FormClosing", "UsePhilips: " & UsePhilips.ToString)
         Try
             ' Device shutdown runs in its own Try, so a device error never blocks the save
@@ -928,8 +925,6 @@ Public Class FormAudio
         ' During recording, position and duration are not read; RecordingDuration keeps the label
         ' current.
         If Not isRecording Then
-            ls_Position = ""
-            ls_Duration = ""
             ls_Position = audioSoundRecorder1.RecordedSound.GetFormattedPlaybackPosition(False, False).Trim()
             ls_Duration = audioSoundRecorder1.RecordedSound.GetFormattedDuration(False, False).Trim()
 
@@ -1352,7 +1347,7 @@ Public Class FormAudio
                     BtnRec.HideDropDown()
                 End If
                 ' The record button toggles, stopping a recording in progress or starting one.
-                If (isRecording) Then
+                If isRecording Then
                     StopAudio()
                 Else
                     Record()
