@@ -755,7 +755,7 @@ Public Class FormAudio
 
     End Sub
 
-    Private Sub BtnRec_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnRec.ButtonClick, BtnRec.ButtonClick
+    Private Sub BtnRec_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnRec.ButtonClick
 
         ' This guard also covers calls from Record and from the SpeechMike handler, which pass no
         ' sender.
